@@ -240,10 +240,10 @@ Public Class frmMain
             swOutput.WriteLine(sNewLine)
             sNewLine = "!HDR" & vbTab & "PROD" & vbTab & "VER" & vbTab & "REL" & vbTab & "IIFVER" & vbTab & "DATE" & vbTab & "TIME" & vbTab & "ACCTNT" & vbTab & "ACCNTSPLITTIME"
             swOutput.WriteLine(sNewLine)
-            ' Both DATE and TIME get today's date. The next field is the whole seconds from the
-            ' fixed time to midnight today.
+            ' DATE gets today's date. TIME gets the whole seconds from the fixed time to midnight
+            ' today.
             sNewLine = "HDR" & vbTab & "QuickBooks Pro for Windows" & vbTab & "Version 6.0" & vbTab & "Release R6P" & vbTab & "1" _
-                    & vbTab & Today.ToString("yyyy-MM-dd") & vbTab & Today.ToString("yyyy-MM-dd") & vbTab & DateDiff(DateInterval.Second, Convert.ToDateTime("1969-12-31 20:00:00"), Today).ToString & vbTab & "N" & vbTab & "0"
+                    & vbTab & Today.ToString("yyyy-MM-dd") & vbTab & DateDiff(DateInterval.Second, Convert.ToDateTime("1969-12-31 20:00:00"), Today).ToString & vbTab & "N" & vbTab & "0"
             swOutput.WriteLine(sNewLine)
 
             While parser.EndOfData = False
