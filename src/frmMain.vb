@@ -105,15 +105,15 @@ Public Class frmMain
         ' file of that name is replaced.
         Dim sOutputFile As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(sFile), System.IO.Path.GetFileNameWithoutExtension(sFile)) & "_" & txtSuffix.Text & System.IO.Path.GetExtension(sFile)
         Dim swOutput As System.IO.StreamWriter = Nothing
-        ' This runs before the Try, so an error deleting the old output is not caught by the
-        ' handler below. A missing file is not an error.
-        System.IO.File.Delete(sOutputFile)
 
         Try
+            ' An error deleting the old output is shown by the handler below, and the other
+            ' files are still fixed. A missing file is not an error.
+            System.IO.File.Delete(sOutputFile)
             asText = System.IO.File.ReadAllLines(sFile)
 
-            ' An empty input creates no output file. The loop then runs zero times, so the Nothing
-            ' writer is never used.
+            ' An empty input creates no output file and is not listed as fixed. The loop then runs
+            ' zero times, so the Nothing writer is never used.
             If asText.Count > 0 Then swOutput = System.IO.File.CreateText(sOutputFile)
 
             Do While iLine < asText.Length
@@ -196,7 +196,7 @@ Public Class frmMain
                     If sNewLine <> String.Empty Then swOutput.WriteLine(sNewLine)
                 End If
             Loop
-            fnFixTimerFile = sOutputFile
+            fnFixTimerFile = If(swOutput Is Nothing, String.Empty, sOutputFile)
         Catch ex As Exception
             ' An empty return tells the caller the file failed, and it is not listed as fixed.
             fnFixTimerFile = String.Empty
@@ -216,13 +216,14 @@ Public Class frmMain
 
         Dim sOutputFile As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(sFile), System.IO.Path.GetFileNameWithoutExtension(sFile)) & "_" & txtSuffix.Text & System.IO.Path.GetExtension(sFile)
         Dim swOutput As System.IO.StreamWriter = Nothing
-        System.IO.File.Delete(sOutputFile)
+        Dim parser As TextFieldParser = Nothing
 
         ' Only changes the in-memory setting; Save is not called here.
         If My.Settings.QBCompanyID = "" Then My.Settings.QBCompanyID = "835645671"
 
         Try
-            Dim parser As New TextFieldParser(sFile)
+            System.IO.File.Delete(sOutputFile)
+            parser = New TextFieldParser(sFile)
 
             If parser Is Nothing Then
                 Return String.Empty
@@ -318,6 +319,7 @@ Public Class frmMain
                 swOutput.Flush()
                 swOutput.Close()
             End If
+            If parser IsNot Nothing Then parser.Close()
         End Try
     End Function
 End Class

@@ -13,17 +13,44 @@ Public Class FrmMainTests
         Return form
     End Function
 
-    ' Sets the dialog's file name as Select Files would, clicks Fix Files and returns the lines
-    ' of the fixed file.
+    ' Writes each named input file and sets the dialog's file names as Select Files would.
+    Private Sub SelectFiles(form As frmMain, asInput() As String, ParamArray asName() As String)
+        Dim dlgFile = GetType(frmMain).GetField("mdlgFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+        Dim asFile = asName.Select(Function(sName) Path.Combine(msFolder, sName & ".IIF")).ToArray()
+        For Each sFile In asFile
+            File.WriteAllLines(sFile, asInput)
+        Next
+        GetType(FileDialog).GetField("fileNames", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(dlgFile, asFile)
+    End Sub
+
+    ' Selects one file, clicks Fix Files and returns the lines of the fixed file.
     Private Function FixFile(form As frmMain, sName As String, ParamArray asInput() As String) As String()
-        Dim sInput As String = Path.Combine(msFolder, sName & ".IIF")
-        File.WriteAllLines(sInput, asInput)
-        Dim dlgFile = CType(GetType(frmMain).GetField("mdlgFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), OpenFileDialog)
-        dlgFile.FileName = sInput
+        SelectFiles(form, asInput, sName)
         form.btnFix.PerformClick()
         Assert.Equal(sName & "_Fixed.IIF", form.lstFixed.Items(form.lstFixed.Items.Count - 1))
         Return File.ReadAllLines(Path.Combine(msFolder, sName & "_Fixed.IIF"))
     End Function
+
+    ' The old output of the first file can't be deleted (a folder holds its name): Fix Files
+    ' shows one error box, which is closed here, and goes on to fix the second file.
+    Private Sub FixBlockedThenGoodFile(form As frmMain, ParamArray asInput() As String)
+        Directory.CreateDirectory(Path.Combine(msFolder, "blocked_Fixed.IIF"))
+        SelectFiles(form, asInput, "blocked", "good")
+        Dim iFixed As Integer = form.lstFixed.Items.Count
+        Dim iBoxes As Integer = 0
+        Using tmrClose As New Timer With {.Interval = 100}
+            AddHandler tmrClose.Tick, Sub()
+                                          For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToList()
+                                              iBoxes += 1
+                                              box.Close()
+                                          Next
+                                      End Sub
+            tmrClose.Start()
+            form.btnFix.PerformClick()
+        End Using
+        Assert.Equal(1, iBoxes)
+        Assert.Equal({"good_Fixed.IIF"}, form.lstFixed.Items.Cast(Of String).Skip(iFixed))
+    End Sub
 
     Private Shared Function Row(ParamArray asField() As String) As String
         Return String.Join(vbTab, asField)
@@ -85,6 +112,7 @@ Public Class FrmMainTests
                 Row("TIMEACT", "12/02/26", "JobA", "Ann", "Day pto", "Vacation", "8:00", "", "Holiday", "N", "0"),
                 Row("TIMEACT", "12/03/26", "JobB", "Bob", "Consulting", "Hourly", "1:00", "", "First line second line third line", "N", "1")}),
                 FixFile(form, "week", asInput))
+            FixBlockedThenGoodFile(form, asInput)
         End Using
     End Sub
 
@@ -119,6 +147,7 @@ Public Class FrmMainTests
                 Row("!EMP", "NAME", "REFNUM", "TIMESTAMP", "INIT", "FIRSTNAME", "MIDINIT", "LASTNAME", "SALUTATION", "HIDDEN", "DELCOUNT"),
                 Row("EMP", "Smith" & vbTab & "Ann", "v2", "v3", "v4", "v19", "v20", "v21", "v22", "v38", "v39")},
                 asOutput)
+            FixBlockedThenGoodFile(form, Row("CLASS", "Office", "7"))
         End Using
     End Sub
 End Class
