@@ -1,6 +1,6 @@
 ' Tests through the real frmMain: the form is shown, its buttons clicked, and the files it
 ' writes read back. Mono's Windows Forms is single-threaded, so the tests run one at a time.
-' No test reaches a MessageBox: it would wait for a click.
+' An error box waits for a click, so the test that reaches one closes it from a timer.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class FrmMainTests
