@@ -211,7 +211,6 @@ Public Class frmMain
     Private Function fnFixListFile(ByVal sFile As String) As String
         Dim sNewLine As String = Nothing
         Dim sLine As String = Nothing
-        Dim sPayroll As String = String.Empty
         Dim asLine() As String = Nothing
 
         Dim sOutputFile As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(sFile), System.IO.Path.GetFileNameWithoutExtension(sFile)) & "_" & txtSuffix.Text & System.IO.Path.GetExtension(sFile)
